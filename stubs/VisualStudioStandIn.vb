@@ -54,8 +54,7 @@ Public Class VisualStudioStandIn
 
     Private Function MakeDte(ByVal addins As AddIn()) As DTE
         Dim list = Answering(Of AddIns)(New Dictionary(Of String, Func(Of Object(), Object)) From {
-            {"GetEnumerator", Function(args) addins.GetEnumerator()},
-            {"get_Count", Function(args) addins.Length}})
+            {"GetEnumerator", Function(args) addins.GetEnumerator()}})
         Return Answering(Of DTE)(New Dictionary(Of String, Func(Of Object(), Object)) From {
             {"get_AddIns", Function(args) list}})
     End Function
