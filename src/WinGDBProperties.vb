@@ -166,7 +166,7 @@ Public Class WinGDBProperties
         Dim argumentString As String = Nothing
 
         ' A project name "app" gives the argument "--project app". An empty name gives
-        ' "--solution" alone.
+        ' "--solution". The quoted file path follows as "--file".
         If (d_projectName.Length > 0) Then
             argumentString = "--project " & d_projectName
         Else
@@ -175,7 +175,7 @@ Public Class WinGDBProperties
 
         ' The engine's returned text is passed straight through. An empty string means success;
         ' anything else is the message.
-        exportProperties = d_hEngine.executeCommand("ExportProperties", argumentString)
+        exportProperties = d_hEngine.executeCommand("ExportProperties", argumentString & " --file " & """" & filePath & """")
     End Function
 
     ''' <summary>
@@ -196,7 +196,7 @@ Public Class WinGDBProperties
             argumentString = "--solution"
         End If
 
-        exportPersistentProperties = d_hEngine.executeCommand("ExportPersistentProperties", argumentString)
+        exportPersistentProperties = d_hEngine.executeCommand("ExportPersistentProperties", argumentString & " --file " & """" & filePath & """")
     End Function
 
     ''' <summary>
@@ -217,7 +217,7 @@ Public Class WinGDBProperties
             argumentString = "--solution"
         End If
 
-        importProperties = d_hEngine.executeCommand("ImportProperties", argumentString)
+        importProperties = d_hEngine.executeCommand("ImportProperties", argumentString & " --file " & """" & filePath & """")
     End Function
 
     ''' <summary>
@@ -238,7 +238,7 @@ Public Class WinGDBProperties
             argumentString = "--solution"
         End If
 
-        importPersistentProperties = d_hEngine.executeCommand("ImportPersistentProperties", argumentString)
+        importPersistentProperties = d_hEngine.executeCommand("ImportPersistentProperties", argumentString & " --file " & """" & filePath & """")
     End Function
 
     ''' <summary>

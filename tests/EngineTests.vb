@@ -66,15 +66,15 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub ExportAndImport_SendTheirCommandsForTheProject()
+    Public Sub ExportAndImport_SendTheirCommandsForTheProjectAndFile()
         Dim properties = engine.getProjectProperties("App")
         properties.exportProperties("app.xml")
         properties.exportPersistentProperties("app.xml")
         properties.importProperties("app.xml")
         vs.Answer = "cannot read app.xml"
         Assert.Equal("cannot read app.xml", properties.importPersistentProperties("app.xml"))
-        Assert.Equal({"ExportProperties --project App", "ExportPersistentProperties --project App",
-                      "ImportProperties --project App", "ImportPersistentProperties --project App"}, Sent())
+        Assert.Equal({"ExportProperties --project App --file ""app.xml""", "ExportPersistentProperties --project App --file ""app.xml""",
+                      "ImportProperties --project App --file ""app.xml""", "ImportPersistentProperties --project App --file ""app.xml"""}, Sent())
     End Sub
 
     <Theory>
@@ -83,7 +83,7 @@ Public Class EngineTests
     Public Sub Scope_ProjectNameOrSolution(ByVal projectName As String, ByVal scope As String)
         engine.getProjectProperties(projectName).exportPersistentProperties("out.xml")
         engine.cleanProject(projectName)
-        Assert.Equal({"ExportPersistentProperties " & scope, "WinGDB.AddIn.RemoteClean " & scope}, Sent())
+        Assert.Equal({"ExportPersistentProperties " & scope & " --file ""out.xml""", "WinGDB.AddIn.RemoteClean " & scope}, Sent())
     End Sub
 
     <Fact>
