@@ -208,7 +208,7 @@ Public Class WinGDBEngine
             hAddin = Nothing
         Catch e As Exception
             Dim extCollection As ObjectExtenders = d_hDTE.ObjectExtenders
-            hAddin = extCollection.GetExtender("{610d4616-d0d5-11d2-8599-006097c68e81}", "WinGDBExt", Me)
+            hAddin = extCollection.GetExtender(EnvDTE.Constants.vsCATIDGenericProject, "WinGDBExt", Me)
         End Try
         Return hAddin
     End Function

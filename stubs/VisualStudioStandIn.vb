@@ -9,7 +9,6 @@ Imports EnvDTE
 Public Class VisualStudioStandIn
 
     Public Const AddinName As String = "WinGDB"
-    Public Const ExtenderCATID As String = "{610d4616-d0d5-11d2-8599-006097c68e81}"
     Public Const ExtenderName As String = "WinGDBExt"
 
     ''' <summary>The automation object to hand to the library.</summary>
@@ -37,13 +36,13 @@ Public Class VisualStudioStandIn
 
     ''' <summary>
     ''' Visual Studio without an add-in list (AddIns throws), that hands the add-in out as an
-    ''' extender for ExtenderCATID and ExtenderName, and for no other.
+    ''' extender for the generic project category and ExtenderName, and for no other.
     ''' </summary>
     Public Shared Function WithExtenderOnly() As VisualStudioStandIn
         Dim vs As New VisualStudioStandIn()
         Dim hAddin As AddIn = vs.MakeAddin(AddinName, vs.MakeCommandTarget())
         Dim extenders = Answering(Of ObjectExtenders)(New Dictionary(Of String, Func(Of Object(), Object)) From {
-            {"GetExtender", Function(args) If(args(0) = ExtenderCATID AndAlso args(1) = ExtenderName, hAddin, Nothing)}})
+            {"GetExtender", Function(args) If(args(0) = EnvDTE.Constants.vsCATIDGenericProject AndAlso args(1) = ExtenderName, hAddin, Nothing)}})
         vs._Dte = Answering(Of DTE)(New Dictionary(Of String, Func(Of Object(), Object)) From {
             {"get_AddIns", Function(args)
                                Throw New NotSupportedException("This Visual Studio has no add-ins.")
