@@ -1083,9 +1083,8 @@ Public Class WinGDBProperties
             ' passes only the key and value.
             setStringProperty = d_hEngine.setProjectProperty(d_projectName, propertyName, propertyValue)
         Else
-            ' The solution result goes through CStr, so both branches hand back a String. Callers
-            ' test that string for emptiness to detect success.
-            setStringProperty = CStr(d_hEngine.setSolutionProperty(propertyName, propertyValue))
+            ' Callers test the returned string for emptiness to detect success.
+            setStringProperty = d_hEngine.setSolutionProperty(propertyName, propertyValue)
         End If
     End Function
 
